@@ -1,10 +1,11 @@
 Imports System.Data.SqlClient
+Imports System.Configuration
 Imports System.Text
 
 Public Class ElteviaDataLayer
     Sub ExecuteElteviaDB(query As String)
         Try
-            Using con As New SqlConnection("Data Source=203.0.113.10;Initial Catalog=DBElteviaSoftwareAccess;User ID=sampleUser;Password=<password>")
+            Using con As New SqlConnection(ConfigurationManager.ConnectionStrings("DBEltevia").ConnectionString)
                 con.Open()
                 Using cmd As New SqlCommand(query, con)
                     cmd.CommandType = CommandType.Text
@@ -19,7 +20,7 @@ Public Class ElteviaDataLayer
     End Sub
 
     Private Sub ExecuteElteviaDB(query As String, parameters() As SqlParameter)
-        Using con As New SqlConnection("Data Source=203.0.113.10;Initial Catalog=DBElteviaSoftwareAccess;User ID=sampleUser;Password=<password>")
+        Using con As New SqlConnection(ConfigurationManager.ConnectionStrings("DBEltevia").ConnectionString)
             con.Open()
             Using cmd As New SqlCommand(query, con)
                 cmd.CommandType = CommandType.Text
@@ -32,7 +33,7 @@ Public Class ElteviaDataLayer
     Function FetchDatatableWeb(_sQuery As String) As DataTable
         Try
             Dim dt As New DataTable
-            Using con As SqlConnection = New SqlConnection("Data Source=203.0.113.10;Initial Catalog=DBElteviaSoftwareAccess;User ID=sampleUser;Password=<password>")
+            Using con As SqlConnection = New SqlConnection(ConfigurationManager.ConnectionStrings("DBEltevia").ConnectionString)
 
                 Using da As New SqlDataAdapter(_sQuery, con)
                     da.Fill(dt)
@@ -62,7 +63,7 @@ Public Class ElteviaDataLayer
     Function FetchDataSetWeb(_sQuery As String) As DataSet
         Try
             Dim ds As New DataSet
-            Using con As SqlConnection = New SqlConnection("Data Source=203.0.113.10;Initial Catalog=DBElteviaSoftwareAccess;User ID=sampleUser;Password=<password>")
+            Using con As SqlConnection = New SqlConnection(ConfigurationManager.ConnectionStrings("DBEltevia").ConnectionString)
 
                 Using da As New SqlDataAdapter(_sQuery, con)
                     da.Fill(ds)
@@ -75,7 +76,7 @@ Public Class ElteviaDataLayer
     End Function
     Private Function FetchDataSetWeb(_sQuery As String, parameters() As SqlParameter) As DataSet
         Dim ds As New DataSet
-        Using con As SqlConnection = New SqlConnection("Data Source=203.0.113.10;Initial Catalog=DBElteviaSoftwareAccess;User ID=sampleUser;Password=<password>")
+        Using con As SqlConnection = New SqlConnection(ConfigurationManager.ConnectionStrings("DBEltevia").ConnectionString)
 
             Using da As New SqlDataAdapter(_sQuery, con)
                 da.SelectCommand.Parameters.AddRange(parameters)
@@ -89,7 +90,7 @@ Public Class ElteviaDataLayer
             Dim VendorAccessID As Integer
             Dim sMasterQuery As String = "IF Not Exists (Select Null From dbo.tb_VendorMaster where MemberCode = @MemberCode and SerialNo = @SerialNo) begin Insert into dbo.tb_VendorMaster (MemberCode, SerialNo, CompanyName, ContactName) Values (@MemberCode, @SerialNoTrim, @CompanyName, @ContactName) Select @@Identity End Else Begin Select ID from dbo.tb_VendorMaster Where MemberCode = @MemberCode and SerialNo = @SerialNo End"
             Dim SerialNoTrim As String = SerialNo.Trim
-            Using ConI As SqlConnection = New SqlConnection("Data Source=203.0.113.10;Initial Catalog=DBElteviaSoftwareAccess;User ID=sampleUser;Password=<password>")
+            Using ConI As SqlConnection = New SqlConnection(ConfigurationManager.ConnectionStrings("DBEltevia").ConnectionString)
                 ConI.Open()
                 Using Cmd As SqlCommand = New SqlCommand(sMasterQuery, ConI)
                     Cmd.Parameters.AddWithValue("@MemberCode", If(MemberCode, ""))
@@ -119,7 +120,7 @@ Public Class ElteviaDataLayer
             sQuery.Append("IF Not Exists (Select 1 from dbo.tb_VendorAccessControl where MemberCodeID = '" & MemberCodeID & "' and SoftwareID = " & 4 & ") begin Insert into dbo.tb_VendorAccessControl (SoftwareID, MemberCodeID, ActNo, FromDate, ToDate, IsActive)")
             sQuery.Append(" Values (" & 4 & ", " & MemberCodeID & ", @ActNo, @FromDate, @ToDate, " & IsActive & ") Select @@Identity End ")
             sQuery.Append(" Else Begin Select ID from dbo.tb_VendorAccessControl Where MemberCodeID = '" & MemberCodeID & "' and SoftwareID = " & 4 & " End")
-            Using ConC As SqlConnection = New SqlConnection("Data Source=203.0.113.10;Initial Catalog=DBElteviaSoftwareAccess;User ID=sampleUser;Password=<password>")
+            Using ConC As SqlConnection = New SqlConnection(ConfigurationManager.ConnectionStrings("DBEltevia").ConnectionString)
                 ConC.Open()
                 Using cmd As New SqlCommand(sQuery.ToString, ConC)
                     cmd.Parameters.AddWithValue("@ActNo", If(ActNo, ""))

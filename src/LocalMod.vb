@@ -11,6 +11,54 @@ Module LocalMod
     Public LocalIPAddress As String = ""
     Public globalPdfPWD() As Byte = System.Text.Encoding.Default.GetBytes("eltevia")
     Public CPUID As String
+
+    ''' <summary>
+    ''' The licensed company, its prepaid PDF balance and the last payment, as the licence check,
+    ''' signing and refill read and set them.
+    ''' </summary>
+    Public Structure CompanyInfo
+        Public MemberCode As String
+        Public SerialNo As String
+        Public ActNo As String
+        Public CompanyName As String
+        Public MemberCodeID As Integer
+        Public VendoreAccessID As Integer
+        Public PdfID As Integer
+        Public PdfBalance As Integer
+        Public PdfRecharge As Integer
+        Public PayAmount As Double
+        Public PaymentStatus As String
+        Public TransactionID As String
+    End Structure
+
+    ''' <summary>
+    ''' The values of the local licence kept under HKCU.
+    ''' </summary>
+    Public Structure RegistryInfo
+        Public Serialno As String
+        Public ActivationNo As String
+        Public CompanyName As String
+        Public ContactPerson As String
+        Public ExpiryDate As String
+        Public SignupDate As String
+        Public Version As String
+    End Structure
+
+    Public CompanyDetails As CompanyInfo
+    Public RegistryDetails As RegistryInfo
+
+    Public gSerialno As String
+    Public gActivationNo As String
+    Public sprdfrom As String
+    Public sPrdTo As String
+    Public sCV As String
+    Public gstrCompany As String
+    Public gContactPerson As String
+    Public RegistrationFails As Boolean
+    Public VersionFails As Boolean
+    Public ExpiryFails As Boolean
+    Public sQuery As StringBuilder
+    Public aModuleName As String
     ''' <summary>
     ''' Startup order matters: the splash appears first, then a trivial web query proves
     ''' connectivity; any failure there ends the process before registration is checked.
@@ -98,5 +146,31 @@ Module LocalMod
         End Try
     End Sub
 
+
+    ''' <summary>
+    ''' Keeps registry values and stored dates unreadable at a glance; DecryptText gives back what
+    ''' EncryptText was given, and empty text stays empty.
+    ''' </summary>
+    Public Function EncryptText(ByVal text As String) As String
+        If String.IsNullOrEmpty(text) Then Return String.Empty
+        Return Convert.ToBase64String(Encoding.UTF8.GetBytes(text))
+    End Function
+
+    Public Function DecryptText(ByVal text As String) As String
+        If String.IsNullOrEmpty(text) Then Return String.Empty
+        Return Encoding.UTF8.GetString(Convert.FromBase64String(text))
+    End Function
+
+    ''' <summary>
+    ''' Writes the .inf beside the executable that CheckAccessAndValidity reads back: the serial
+    ''' number, then the activation number.
+    ''' </summary>
+    Public Sub WriteSerialNoCodeActivationCode(ByVal ActNo As String)
+        Using objStreamWriter As New StreamWriter(Application.StartupPath & "\" & aModuleName & ".inf", False)
+            objStreamWriter.WriteLine(CompanyDetails.SerialNo)
+            objStreamWriter.WriteLine(ActNo)
+        End Using
+        CompanyDetails.ActNo = ActNo
+    End Sub
 
 End Module

@@ -1,5 +1,6 @@
 Imports System.Net
 Imports System.Net.Http
+Imports System.Configuration
 Imports Newtonsoft.Json
 
 Public Class RazorpayAPI
@@ -38,7 +39,7 @@ Public Class RazorpayAPI
             ' This setting applies process-wide. .NET 4.5 does not enable TLS 1.2 by default.
             System.Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
-            Dim response = Await client.PostAsync("https://api.razorpay.com/v1/orders", content)
+            Dim response = Await client.PostAsync(ConfigurationManager.AppSettings("RazorpayOrdersUrl"), content)
 
             ' The body is returned whatever the status code, so callers must tell an order from an
             ' error response.

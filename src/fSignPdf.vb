@@ -102,6 +102,31 @@ Public Class fSignPdf
     End Sub
 
     ''' <summary>
+    ''' Notes the start, takes the folders from the options in Panel3, then reads the signature,
+    ''' which starts the worker. The automatic option puts the signed copies in a Signed folder
+    ''' and moves the originals into an UnSigned folder beside the source.
+    ''' </summary>
+    Private Sub btnSign_Click(sender As Object, e As EventArgs)
+        Try
+            start = DateTime.Now
+            lblStart.Text = "Start : " & start.ToLongTimeString()
+            If optAutoSeparate.Checked Then
+                Dim sourceFolder As String = If(optSinglePdf.Checked, Path.GetDirectoryName(txtFolderPath.Text), txtFolderPath.Text)
+                signedFolderPath = sourceFolder & "\Signed"
+                unSignedFolderPath = sourceFolder & "\UnSigned"
+                Directory.CreateDirectory(signedFolderPath)
+                Directory.CreateDirectory(unSignedFolderPath)
+            Else
+                signedFolderPath = txtSeparateSignPath.Text
+                unSignedFolderPath = String.Empty
+            End If
+            ReadSignature()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Returns early with a message when a certificate has expired or no name matches. Otherwise it
     ''' sizes the progress bar and starts the worker.
     ''' </summary>
@@ -242,7 +267,7 @@ Public Class fSignPdf
                     Dim pageContentUnder As PdfContentByte = stamper.GetUnderContent(i + 1)
                     Dim bf2 As BaseFont = BaseFont.CreateFont(BaseFont.HELVETICA, BaseFont.CP1252, BaseFont.EMBEDDED)
                     pageContentUnder.BeginText()
-                    pageContentUnder.SetColorFill(BaseColor.LIGHT_GRAY)
+                    pageContentUnder.SetColorFill(BaseColor.LightGray)
                     pageContentUnder.SetFontAndSize(bf2, 80)
                     ' The position and the 45-degree angle are fixed in points, whatever the page
                     ' size.
@@ -277,7 +302,7 @@ Public Class fSignPdf
                 ' Rectangle in PDF points from the lower-left corner, placed on the last page,
                 ' with the field named after the typed signature name.
                 .SetVisibleSignature(New iTextSharp.text.Rectangle(20, 20, 180, 50), reader.NumberOfPages, txtSignName.Text)
-                .SignatureRenderingMode = PdfSignatureAppearance.RenderingMode.GRAPHIC_AND_DESCRIPTION
+                .Render = PdfSignatureAppearance.SignatureRender.GraphicAndDescription
             End With
 
             If chkSignAllPages.Checked AndAlso reader.NumberOfPages > 1 Then
@@ -387,7 +412,7 @@ Public Class fSignPdf
                         Dim pageContentUnder As PdfContentByte = stamper.GetOverContent(i + 1)
                         Dim bf2 As BaseFont = BaseFont.CreateFont(BaseFont.HELVETICA, BaseFont.CP1252, BaseFont.EMBEDDED)
                         pageContentUnder.BeginText()
-                        pageContentUnder.SetColorFill(BaseColor.LIGHT_GRAY)
+                        pageContentUnder.SetColorFill(BaseColor.LightGray)
                         pageContentUnder.SetFontAndSize(bf2, 80)
                         pageContentUnder.ShowTextAligned(PdfContentByte.ALIGN_CENTER, txtWatermark.Text.Trim(), 300, 400, 45)
                         pageContentUnder.EndText()
@@ -412,7 +437,7 @@ Public Class fSignPdf
 
                     .SignatureGraphic = iTextSharp.text.Image.GetInstance(Application.StartupPath & "\tick.jpeg")
                     .SetVisibleSignature(New iTextSharp.text.Rectangle(20, 20, 180, 50), reader.NumberOfPages, txtSignName.Text)
-                    .SignatureRenderingMode = PdfSignatureAppearance.RenderingMode.GRAPHIC_AND_DESCRIPTION
+                    .Render = PdfSignatureAppearance.SignatureRender.GraphicAndDescription
                 End With
 
                 If chkSignAllPages.Checked AndAlso reader.NumberOfPages > 1 Then
