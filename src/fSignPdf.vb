@@ -127,8 +127,8 @@ Public Class fSignPdf
     End Sub
 
     ''' <summary>
-    ''' Returns early with a message when a certificate has expired or no name matches. Otherwise it
-    ''' sizes the progress bar and starts the worker.
+    ''' Returns early with a message when the named certificate has expired or no name matches.
+    ''' Otherwise it sizes the progress bar and starts the worker.
     ''' </summary>
     Private Sub ReadSignature()
         Try
@@ -154,9 +154,14 @@ Public Class fSignPdf
                 lstStatus.Items.Add("")
                 Me.Refresh()
 
+                ' Takes the text before the first comma of the subject and the value after its
+                ' first '=', then compares it case-insensitively with the trimmed name. "CN=ABC,
+                ' O=XYZ" yields "ABC". A first part without '=' throws here.
+                Dim isSignName As Boolean = certClient.Subject.ToUpper().Split(New Char() {","c})(0).Split(New Char() {"="c})(1).ToUpper.Equals(txtSignName.Text.ToUpper.Trim())
+
                 ' Both dates are cut to whole days, so a certificate whose end date is today still
-                ' passes. This runs for each certificate visited, before its name is compared.
-                If Date.Compare(DateValue(DateTime.Now.ToString("dd-MMM-yyyy")), CDate(DateValue(DSCEndDate).ToString("dd-MMM-yyyy"))) > 0 Then
+                ' passes. Only the certificate with the typed name is checked.
+                If isSignName AndAlso Date.Compare(DateValue(DateTime.Now.ToString("dd-MMM-yyyy")), CDate(DateValue(DSCEndDate).ToString("dd-MMM-yyyy"))) > 0 Then
                     lstStatus.Items.Add("DSC expired")
                     Me.Refresh()
                     store.Close()
@@ -164,10 +169,7 @@ Public Class fSignPdf
                     Exit Sub
                 End If
 
-                ' Takes the text before the first comma of the subject and the value after its
-                ' first '=', then compares it case-insensitively with the trimmed name. "CN=ABC,
-                ' O=XYZ" yields "ABC". A first part without '=' throws here.
-                If certClient.Subject.ToUpper().Split(New Char() {","c})(0).Split(New Char() {"="c})(1).ToUpper.Equals(txtSignName.Text.ToUpper.Trim()) Then
+                If isSignName Then
                     NoSuchCert = False
                     Exit For
                 Else
@@ -231,13 +233,17 @@ Public Class fSignPdf
             End If
         Catch ex As Exception
             BackgroundWorker1.CancelAsync()
+            ' Marks the run cancelled, so that the completion handler reports no success.
+            e.Cancel = True
 
-            MsgBox(ex.Message, vbCritical)
+            ' The message box is shown on the form's thread.
+            Me.Invoke(Sub() MsgBox(ex.Message, vbCritical))
         End Try
     End Sub
 
     Private Sub SignSinglePdf()
         Dim reader As PdfReader
+        Dim fs As FileStream
         Dim isValidationError As Boolean = False
         Dim nOfPages As Integer = 1
         Try
@@ -250,7 +256,7 @@ Public Class fSignPdf
                 reader = New PdfReader(txtFolderPath.Text)
             End If
 
-            Dim fs As New FileStream(signedFolderPath & "\" & pdfIntact, FileMode.Create)
+            fs = New FileStream(signedFolderPath & "\" & pdfIntact, FileMode.Create)
             ' A null version character keeps the source file's PDF version.
             Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, fs, vbNullChar)
             If chkPwd.Checked Then
@@ -360,6 +366,9 @@ Public Class fSignPdf
                 File.Delete(txtFolderPath.Text)
             End If
         Catch ex As Exception
+            ' Releases the source and the output file of the file that failed.
+            If reader IsNot Nothing Then reader.Close()
+            If fs IsNot Nothing Then fs.Close()
             reader = Nothing
 
             isValidationError = True
@@ -380,6 +389,7 @@ Public Class fSignPdf
 
     Private Sub SignBulkPdf()
         Dim reader As PdfReader
+        Dim fs As FileStream
         Dim isValidationError As Boolean = False
         Dim nOfFiles As Integer = 0
         Dim nOfPages As Integer = 1
@@ -396,7 +406,7 @@ Public Class fSignPdf
                     reader = New PdfReader(pdfFile)
                 End If
 
-                Dim fs As New FileStream(signedFolderPath & "\" & pdfIntact, FileMode.Create)
+                fs = New FileStream(signedFolderPath & "\" & pdfIntact, FileMode.Create)
                 Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, fs, vbNullChar)
                 If chkPwd.Checked Then
                     stamper.SetEncryption(Encoding.Default.GetBytes(txtPwd.Text), reader.ComputeUserPassword(), 2052, PdfWriter.ENCRYPTION_AES_128 Or PdfWriter.DO_NOT_ENCRYPT_METADATA)
@@ -487,6 +497,9 @@ Public Class fSignPdf
                 End If
             Next
         Catch ex As Exception
+            ' Releases the source and the output file of the file that failed.
+            If reader IsNot Nothing Then reader.Close()
+            If fs IsNot Nothing Then fs.Close()
             reader = Nothing
 
             isValidationError = True

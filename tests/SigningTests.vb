@@ -143,9 +143,28 @@ Public Class SigningTests
     End Sub
 
     <Fact>
+    Public Sub FailedSigningIsNotReportedAsDoneAndLeavesNoFileOpen()
+        For Each bulk As Boolean In {False, True}
+            Dim original As String = MakePdf(If(bulk, "batch.pdf", "single.pdf"), 1)
+            Sign(Sub(f)
+                     f.optBulkPdf.Checked = bulk
+                     f.txtFolderPath.Text = If(bulk, folder, original)
+                     f.chkAddWatermarkImage.Checked = True
+                     f.txtWatermarkImagePath.Text = Path.Combine(folder, "no-such-image.png")
+                 End Sub)
+
+            Assert.Single(Ui.Messages)
+            Assert.False(Ui.Said("Digital Signature Done"))
+            For Each pdf As String In Directory.GetFiles(folder, "*.pdf").Concat(Directory.GetFiles(Path.Combine(folder, "Signed")))
+                File.Open(pdf, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+            Next
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ExpiredCertificateIsRefused()
         Dim original As String = MakePdf("late.pdf", 1)
-        Dim expired As X509Certificate2 = ExpiredCertificate()
+        Dim expired As X509Certificate2 = Certificate("CN=Expired Signer", Date.UtcNow.AddYears(-1))
         Dim store As New X509Store(StoreName.My, StoreLocation.CurrentUser)
         store.Open(OpenFlags.ReadWrite)
         store.Add(expired)
@@ -161,17 +180,53 @@ Public Class SigningTests
         Assert.True(File.Exists(original))
     End Sub
 
-    Private Function ExpiredCertificate() As X509Certificate2
+    <Fact>
+    Public Sub ExpiredCertificateOfAnotherNameDoesNotStopSigning()
+        Dim original As String = MakePdf("valid.pdf", 1)
+        Dim form As fSignPdf = Nothing
+        Dim added As New List(Of X509Certificate2)
+        Dim store As New X509Store(StoreName.My, StoreLocation.CurrentUser)
+        store.Open(OpenFlags.ReadWrite)
+        Try
+            ' The store lists its certificates in no set order: pairs are added until an expired
+            ' one is listed before the valid one that the name picks.
+            Do
+                added.Add(Certificate("CN=Old Signer", Date.UtcNow.AddYears(-1)))
+                added.Add(Certificate("CN=Fresh Signer", Date.UtcNow.AddYears(1)))
+                store.Add(added(added.Count - 2))
+                store.Add(added(added.Count - 1))
+            Loop Until ListedBefore("CN=Old Signer", "CN=Fresh Signer") OrElse added.Count >= 40
+            form = Sign(Sub(f) f.txtFolderPath.Text = original, "Fresh Signer")
+        Finally
+            For Each certificate As X509Certificate2 In added
+                store.Remove(certificate)
+            Next
+            store.Close()
+        End Try
+
+        Assert.False(Ui.Said("DSC expired"))
+        Assert.Contains("Username = CN=Fresh Signer", form.lstStatus.Items.Cast(Of String)())
+    End Sub
+
+    Private Function ListedBefore(first As String, second As String) As Boolean
+        Dim store As New X509Store(StoreName.My, StoreLocation.CurrentUser)
+        store.Open(OpenFlags.ReadOnly)
+        Dim subjects As List(Of String) = store.Certificates.Cast(Of X509Certificate2)().Select(Function(c) c.Subject).ToList()
+        store.Close()
+        Return subjects.IndexOf(first) < subjects.IndexOf(second)
+    End Function
+
+    Private Function Certificate(subject As String, notAfter As Date) As X509Certificate2
         Dim keys As New RsaKeyPairGenerator()
         keys.Init(New KeyGenerationParameters(New SecureRandom(), 1024))
         Dim pair As AsymmetricCipherKeyPair = keys.GenerateKeyPair()
-        Dim name As New X509Name("CN=Expired Signer")
+        Dim name As New X509Name(subject)
         Dim generator As New X509V3CertificateGenerator()
         generator.SetSerialNumber(BigInteger.ValueOf(Date.Now.Ticks))
         generator.SetIssuerDN(name)
         generator.SetSubjectDN(name)
-        generator.SetNotBefore(Date.UtcNow.AddYears(-2))
-        generator.SetNotAfter(Date.UtcNow.AddYears(-1))
+        generator.SetNotBefore(notAfter.AddYears(-2))
+        generator.SetNotAfter(notAfter)
         generator.SetPublicKey(pair.Public)
         Return New X509Certificate2(generator.Generate(New Asn1SignatureFactory("SHA256WITHRSA", pair.Private)).GetEncoded())
     End Function
