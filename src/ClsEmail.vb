@@ -20,9 +20,9 @@ Public Class ClsEmail
     End Sub
 
     Public Sub SendSignedDocsToClient(ByVal _ToAddress As String, ClientCode As String, _Name As String, SignedDocPath As String)
-        ' Each semicolon-separated entry becomes one CC address. An empty entry, such as one left
-        ' by a trailing semicolon, makes CC.Add throw.
-        Dim ReceipientCCList As String() = ConfigurationManager.AppSettings("CCemail").Split(";")
+        ' Each semicolon-separated entry becomes one CC address. Empty entries, such as one left
+        ' by a trailing semicolon, are passed over.
+        Dim ReceipientCCList As String() = ConfigurationManager.AppSettings("CCemail").Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
         Dim _Matter As String() = ConfigurationManager.AppSettings("EmailBodyMatter").Split(";")
         Dim MailSubject As String = ConfigurationManager.AppSettings("EmailSubject").Trim() + " " + _Name + " Client Code: " + ClientCode
         Dim ReplyMail As String = ConfigurationManager.AppSettings("ReplyEmail").Trim()
@@ -97,8 +97,13 @@ Public Class ClsEmail
             .Subject = MailSubject
             mail.Body = sHTML.ToString()
         End With
-        ' Sends synchronously. SMTP failures are not caught here and reach the caller.
-        SmtpServer.Send(mail)
+        ' Sends synchronously. SMTP failures are not caught here and reach the caller. Disposing
+        ' the message releases the attached document.
+        Try
+            SmtpServer.Send(mail)
+        Finally
+            mail.Dispose()
+        End Try
 
     End Sub
 

@@ -21,6 +21,7 @@ Partial Public Class Form2
             Else
                 MsgBox("IsEncrypted = No")
             End If
+            r.Close()
         Catch ex As Exception
             If ex.Message.ToUpper.Contains("BAD USER PASSWORD") Then
                 MsgBox("IsEncrypted = Yes")

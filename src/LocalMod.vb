@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.IO
 Imports System.Text
 Imports System.Windows.Forms
@@ -9,7 +10,7 @@ Module LocalMod
     Public Const LiveMode As Boolean = True
 
     Public LocalIPAddress As String = ""
-    Public globalPdfPWD() As Byte = System.Text.Encoding.Default.GetBytes("eltevia")
+    Public globalPdfPWD() As Byte = System.Text.Encoding.Default.GetBytes(ConfigurationManager.AppSettings("PdfPassword"))
     Public CPUID As String
 
     ''' <summary>
@@ -82,6 +83,7 @@ Module LocalMod
 
             CheckAccessAndValidity()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
             End
         End Try
     End Sub

@@ -5,13 +5,13 @@ Imports Newtonsoft.Json
 
 Public Class RazorpayAPI
 
-    ' Razorpay API Key and Secret
+    ' Razorpay API Key and Secret; the secrets come from the settings
     Public Const testkey_id As String = "YOUR_TEST_KEY_ID"
-    Public Const testkey_secret As String = "YOUR_TEST_KEY_SECRET"
+    Public Shared ReadOnly testkey_secret As String = ConfigurationManager.AppSettings("RazorpayTestKeySecret")
 
 
     Public Const Livekey_id As String = "YOUR_LIVE_KEY_ID"
-    Public Const Livekey_secret As String = "YOUR_LIVE_KEY_SECRET"
+    Public Shared ReadOnly Livekey_secret As String = ConfigurationManager.AppSettings("RazorpayLiveKeySecret")
 
 
     Public Async Function CreateOrder(amount As Double, receiptId As String) As Task(Of String)

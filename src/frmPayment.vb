@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Text
@@ -64,14 +65,15 @@ Public Class frmPayment
             ' Concatenate order Id and payment Id with a pipe symbol
             Dim message As String = $"{orderId}|{paymentId}"
 
-            ' Generate HMAC-SHA256 hash using your API key as the secret key
-            Dim key = Encoding.UTF8.GetBytes("YOUR_RAZORPAY_KEY_SECRET")
-            Dim hmacsha256 = New HMACSHA256(key)
-            Dim hashBytes = hmacsha256.ComputeHash(Encoding.UTF8.GetBytes(message))
-            Dim generatedSignature As String = BitConverter.ToString(hashBytes).Replace("-", "").ToLower()
+            ' Generate HMAC-SHA256 hash using the API key secret from the settings as the secret key
+            Dim key = Encoding.UTF8.GetBytes(ConfigurationManager.AppSettings("RazorpayKeySecret"))
+            Using hmacsha256 = New HMACSHA256(key)
+                Dim hashBytes = hmacsha256.ComputeHash(Encoding.UTF8.GetBytes(message))
+                Dim generatedSignature As String = BitConverter.ToString(hashBytes).Replace("-", "").ToLower()
 
-            ' Compare generated signature with the one you received from Razorpay
-            Return generatedSignature.Equals(signature)
+                ' Compare generated signature with the one you received from Razorpay
+                Return generatedSignature.Equals(signature)
+            End Using
         Catch
             Throw
         End Try
@@ -101,7 +103,7 @@ Public Class frmPayment
             Exit Sub
         End If
         Try
-            Dim formattedDateTime As String = DateTime.Now.ToString("yyyyMMddhhmmss")
+            Dim formattedDateTime As String = DateTime.Now.ToString("yyyyMMddHHmmss")
             Dim result As String = Await api.CreateOrder(CompanyDetails.PayAmount, Application.ProductName.ToString.Replace(" ", "") & formattedDateTime)
             Dim JsonOrderResult As String = result
             If JsonOrderResult.ToString.Contains("error") Then
@@ -112,7 +114,7 @@ Public Class frmPayment
                 createdOrderId = orderId
                 Dim amount As String = obj("amount").ToString()
                 Dim MyApiKey As String = "YOUR_RAZORPAY_KEY_ID"
-                Dim Description As String = $"{CompanyName.ToString & " - "} + {ProductName.ToString}"
+                Dim Description As String = $"{CompanyName} - {ProductName}"
 
                 ' After obtaining the order ID from the server-side logic
                 Dim htmlContent As String = File.ReadAllText(Path.GetFullPath("checkout.html"))
@@ -124,7 +126,9 @@ Public Class frmPayment
                 Exit Sub
             End If
         Catch ex As Exception
-            Throw
+            ' Nothing waits on this routine, so a failed order is reported here, as a failed load is.
+            MsgBox(ex.Message)
+            Me.Dispose()
         End Try
     End Sub
 

@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.IO
 Imports System.Security.Cryptography
 Imports System.Text
@@ -30,7 +31,7 @@ Public Class frmRazorpay
             End If
 
             MessageBox.Show($"Payment successful! Order ID: {orderId}")
-        Else
+        ElseIf currentUrl.StartsWith("https://cancel.local/") Then
             MsgBox("Patment failed")
         End If
 
@@ -42,14 +43,15 @@ Public Class frmRazorpay
             ' Concatenate order Id and payment Id with a pipe symbol
             Dim message As String = $"{orderId}|{paymentId}"
 
-            ' Generate HMAC-SHA256 hash using your API key as the secret key
-            Dim key = Encoding.UTF8.GetBytes("YOUR_RAZORPAY_KEY_SECRET")
-            Dim hmacsha256 = New HMACSHA256(key)
-            Dim hashBytes = hmacsha256.ComputeHash(Encoding.UTF8.GetBytes(message))
-            Dim generatedSignature As String = BitConverter.ToString(hashBytes).Replace("-", "").ToLower()
+            ' Generate HMAC-SHA256 hash using the API key secret from the settings as the secret key
+            Dim key = Encoding.UTF8.GetBytes(ConfigurationManager.AppSettings("RazorpayKeySecret"))
+            Using hmacsha256 = New HMACSHA256(key)
+                Dim hashBytes = hmacsha256.ComputeHash(Encoding.UTF8.GetBytes(message))
+                Dim generatedSignature As String = BitConverter.ToString(hashBytes).Replace("-", "").ToLower()
 
-            ' Compare generated signature with the one you received from Razorpay
-            Return generatedSignature.Equals(signature)
+                ' Compare generated signature with the one you received from Razorpay
+                Return generatedSignature.Equals(signature)
+            End Using
         Catch
             Throw
         End Try
@@ -71,7 +73,7 @@ Public Class frmRazorpay
             Exit Sub
         End If
         Try
-            Dim formattedDateTime As String = DateTime.Now.ToString("yyyyMMddhhmmss")
+            Dim formattedDateTime As String = DateTime.Now.ToString("yyyyMMddHHmmss")
             Dim result As String = Await api.CreateOrder(CInt(txtAmountToPay.Text), ProductName.Replace(" ", "").Substring(0, 14) & formattedDateTime)
             Dim JsonOrderResult As String = result
             If JsonOrderResult.ToString.Contains("error") Then
@@ -82,7 +84,7 @@ Public Class frmRazorpay
                 createdOrderId = orderId
                 Dim amount As String = obj("amount").ToString()
                 Dim MyApiKey As String = "YOUR_RAZORPAY_KEY_ID"
-                Dim Description As String = $"{CompanyName.ToString & " - "} + {ProductName.ToString}"
+                Dim Description As String = $"{CompanyName} - {ProductName}"
                 ' After obtaining the order ID from the server-side logic
                 Await Me.WebView21.CoreWebView2.ExecuteScriptAsync($"openCheckout('{orderId}','{MyApiKey}','{amount}','{Description}');")
             End If

@@ -1,3 +1,5 @@
+Imports System.Collections.Specialized
+Imports System.Configuration
 Imports System.Reflection
 Imports System.Security.Cryptography
 Imports Microsoft.Web.WebView2.WinForms
@@ -31,6 +33,29 @@ Public Class PaymentTests
                    Assert.True(payment.IsDisposed)
                    Assert.True(Ui.Said("Please Check The Amount"))
                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FailedOrderIsReportedAndClosesTheWindow()
+        CompanyDetails.PayAmount = 500
+        Dim settings As NameValueCollection = ConfigurationManager.AppSettings
+        Dim readOnlyFlag As PropertyInfo = GetType(NameObjectCollectionBase).GetProperty("IsReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim ordersUrl As String = settings("RazorpayOrdersUrl")
+        ' For this test the orders URL names a port where nothing listens.
+        readOnlyFlag.SetValue(settings, False)
+        settings("RazorpayOrdersUrl") = "http://127.0.0.1:9/v1/orders"
+        Try
+            Ui.Run(Sub()
+                       Dim payment As New frmPayment()
+                       payment.Show()
+                       Ui.WaitUntil(Function() payment.IsDisposed, 20)
+                       Assert.True(payment.IsDisposed)
+                   End Sub)
+        Finally
+            settings("RazorpayOrdersUrl") = ordersUrl
+            readOnlyFlag.SetValue(settings, True)
+        End Try
+        Assert.Single(Ui.Messages)
     End Sub
 
     ''' <summary>Opens the payment window for a package and navigates to the URL made from its order id.</summary>
@@ -76,5 +101,17 @@ Public Class PaymentTests
             Assert.Equal("FAILED", CompanyDetails.PaymentStatus)
             Assert.Equal("", CompanyDetails.TransactionID)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub RazorpayWindowReportsAFailureOnlyWhenTheCheckoutIsCancelled()
+        Ui.Run(Sub()
+                   Dim form As New frmRazorpay()
+                   form.Show()
+                   Assert.False(Ui.Said("Patment failed"))
+                   form.Controls.OfType(Of WebView2)().Single().CoreWebView2.Navigate("https://cancel.local/")
+                   Assert.True(Ui.Said("Patment failed"))
+                   form.Dispose()
+               End Sub)
     End Sub
 End Class
