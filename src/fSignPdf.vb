@@ -247,7 +247,7 @@ Public Class fSignPdf
         Dim isValidationError As Boolean = False
         Dim nOfPages As Integer = 1
         Try
-            Dim pdfIntact As String = Path.GetFileName(txtFolderPath.Text)
+            Dim pdfFileName As String = Path.GetFileName(txtFolderPath.Text)
             If chkOriginalPdfPassword.Checked = True Then
                 ' The password is turned into bytes with the machine's ANSI code page, so
                 ' non-ASCII passwords depend on the system locale.
@@ -256,7 +256,7 @@ Public Class fSignPdf
                 reader = New PdfReader(txtFolderPath.Text)
             End If
 
-            fs = New FileStream(signedFolderPath & "\" & pdfIntact, FileMode.Create)
+            fs = New FileStream(signedFolderPath & "\" & pdfFileName, FileMode.Create)
             ' A null version character keeps the source file's PDF version.
             Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, fs, vbNullChar)
             If chkPwd.Checked Then
@@ -271,10 +271,10 @@ Public Class fSignPdf
                 'watermark text 
                 For i As Integer = 0 To stamper.Reader.NumberOfPages - 1
                     Dim pageContentUnder As PdfContentByte = stamper.GetUnderContent(i + 1)
-                    Dim bf2 As BaseFont = BaseFont.CreateFont(BaseFont.HELVETICA, BaseFont.CP1252, BaseFont.EMBEDDED)
+                    Dim watermarkFont As BaseFont = BaseFont.CreateFont(BaseFont.HELVETICA, BaseFont.CP1252, BaseFont.EMBEDDED)
                     pageContentUnder.BeginText()
                     pageContentUnder.SetColorFill(BaseColor.LightGray)
-                    pageContentUnder.SetFontAndSize(bf2, 80)
+                    pageContentUnder.SetFontAndSize(watermarkFont, 80)
                     ' The position and the 45-degree angle are fixed in points, whatever the page
                     ' size.
                     pageContentUnder.ShowTextAligned(PdfContentByte.ALIGN_CENTER, txtWatermark.Text.Trim(), 300, 400, 45)
@@ -358,7 +358,7 @@ Public Class fSignPdf
             ' Runs only after the reader and stream are closed, so the source file is no longer
             ' held open.
             If Not String.IsNullOrEmpty(unSignedFolderPath) Then
-                File.Move(txtFolderPath.Text, unSignedFolderPath & "\" & pdfIntact)
+                File.Move(txtFolderPath.Text, unSignedFolderPath & "\" & pdfFileName)
             End If
 
             'Delete original pdf file
@@ -394,11 +394,11 @@ Public Class fSignPdf
         Dim nOfFiles As Integer = 0
         Dim nOfPages As Integer = 1
         Try
-            Dim pdfIntact As String
+            Dim pdfFileName As String
             Dim values As IEnumerable(Of String) = Directory.EnumerateFiles(txtFolderPath.Text, "*.pdf")
             For Each pdfFile As String In values
-                pdfIntact = String.Empty
-                pdfIntact = Path.GetFileName(pdfFile)
+                pdfFileName = String.Empty
+                pdfFileName = Path.GetFileName(pdfFile)
 
                 If chkOriginalPdfPassword.Checked = True Then
                     reader = New PdfReader(pdfFile, Encoding.Default.GetBytes(txtOriginalPdfPassword.Text))
@@ -406,7 +406,7 @@ Public Class fSignPdf
                     reader = New PdfReader(pdfFile)
                 End If
 
-                fs = New FileStream(signedFolderPath & "\" & pdfIntact, FileMode.Create)
+                fs = New FileStream(signedFolderPath & "\" & pdfFileName, FileMode.Create)
                 Dim stamper As PdfStamper = PdfStamper.CreateSignature(reader, fs, vbNullChar)
                 If chkPwd.Checked Then
                     stamper.SetEncryption(Encoding.Default.GetBytes(txtPwd.Text), reader.ComputeUserPassword(), 2052, PdfWriter.ENCRYPTION_AES_128 Or PdfWriter.DO_NOT_ENCRYPT_METADATA)
@@ -419,13 +419,13 @@ Public Class fSignPdf
                     'watermark text
                     For i As Integer = 0 To stamper.Reader.NumberOfPages - 1
                         ' Drawn over the page content here, while single-file mode draws it under.
-                        Dim pageContentUnder As PdfContentByte = stamper.GetOverContent(i + 1)
-                        Dim bf2 As BaseFont = BaseFont.CreateFont(BaseFont.HELVETICA, BaseFont.CP1252, BaseFont.EMBEDDED)
-                        pageContentUnder.BeginText()
-                        pageContentUnder.SetColorFill(BaseColor.LightGray)
-                        pageContentUnder.SetFontAndSize(bf2, 80)
-                        pageContentUnder.ShowTextAligned(PdfContentByte.ALIGN_CENTER, txtWatermark.Text.Trim(), 300, 400, 45)
-                        pageContentUnder.EndText()
+                        Dim pageContentOver As PdfContentByte = stamper.GetOverContent(i + 1)
+                        Dim watermarkFont As BaseFont = BaseFont.CreateFont(BaseFont.HELVETICA, BaseFont.CP1252, BaseFont.EMBEDDED)
+                        pageContentOver.BeginText()
+                        pageContentOver.SetColorFill(BaseColor.LightGray)
+                        pageContentOver.SetFontAndSize(watermarkFont, 80)
+                        pageContentOver.ShowTextAligned(PdfContentByte.ALIGN_CENTER, txtWatermark.Text.Trim(), 300, 400, 45)
+                        pageContentOver.EndText()
                     Next
                 End If
                 'watermarkimage
@@ -481,7 +481,7 @@ Public Class fSignPdf
 
                 nOfFiles += 1
                 If Not String.IsNullOrEmpty(unSignedFolderPath) Then
-                    File.Move(pdfFile, unSignedFolderPath & "\" & pdfIntact)
+                    File.Move(pdfFile, unSignedFolderPath & "\" & pdfFileName)
                 End If
                 'Delete original pdf file
                 If chkDeleteOriginalPdf.Checked = True Then
