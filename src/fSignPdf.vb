@@ -315,11 +315,9 @@ Public Class fSignPdf
                 nOfPages = reader.NumberOfPages
 
                 Dim n As New PdfDictionary()
-                Dim dic2 As New PdfDictionary()
                 ' Every extra widget shares the appearance stream of the real signature, so each
                 ' page shows the same stamp.
                 n.Put(PdfName.N, appearance.GetAppearance().IndirectReference)
-                dic2.Put(PdfName.AP, n)
                 ' Taken before the loop below so the count in the literal starts from this number.
                 Dim num As PdfIndirectReference = stamper.Writer.PdfIndirectReference
                 ' The reference is written as raw text, so nothing checks that the object exists.
@@ -397,7 +395,6 @@ Public Class fSignPdf
             Dim pdfFileName As String
             Dim values As IEnumerable(Of String) = Directory.EnumerateFiles(txtFolderPath.Text, "*.pdf")
             For Each pdfFile As String In values
-                pdfFileName = String.Empty
                 pdfFileName = Path.GetFileName(pdfFile)
 
                 If chkOriginalPdfPassword.Checked = True Then
@@ -454,9 +451,7 @@ Public Class fSignPdf
                     nOfPages += reader.NumberOfPages
 
                     Dim n As New PdfDictionary()
-                    Dim dic2 As New PdfDictionary()
                     n.Put(PdfName.N, appearance.GetAppearance().IndirectReference)
-                    dic2.Put(PdfName.AP, n)
                     Dim num As PdfIndirectReference = stamper.Writer.PdfIndirectReference
                     Dim lit As New PdfLiteral(CStr(num.Number + 1 + 2 * (reader.NumberOfPages - 1)) & " 0 R")
                     For i = 1 To reader.NumberOfPages - 1
@@ -524,7 +519,6 @@ Public Class fSignPdf
                 Exit Sub
             End If
 
-            Dim sqlHelper As New ElteviaDataLayer
             RefillPdf.ShowDialog()
         Catch ex As Exception
             ' The missing-transaction case is recognised only by this text in the exception
