@@ -15,9 +15,6 @@ Public Class ClsEmail
 
     Dim sHTML As New System.Text.StringBuilder
     Dim SmtpServer As New SmtpClient
-    Public Sub New()
-
-    End Sub
 
     Public Sub SendSignedDocsToClient(ByVal _ToAddress As String, ClientCode As String, _Name As String, SignedDocPath As String)
         ' Each semicolon-separated entry becomes one CC address. Empty entries, such as one left
@@ -91,11 +88,11 @@ Public Class ClsEmail
             ' The file at SignedDocPath must exist when the attachment is created.
             .Attachments.Add(New System.Net.Mail.Attachment(SignedDocPath))
 
-            For index As Integer = 0 To ReceipientCCList.Length - 1 Step 1
+            For index As Integer = 0 To ReceipientCCList.Length - 1
                 .CC.Add(ReceipientCCList(index))
             Next
             .Subject = MailSubject
-            mail.Body = sHTML.ToString()
+            .Body = sHTML.ToString()
         End With
         ' Sends synchronously. SMTP failures are not caught here and reach the caller. Disposing
         ' the message releases the attached document.
