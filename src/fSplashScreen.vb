@@ -19,7 +19,7 @@ Public NotInheritable Class fSplashScreen
 
             ' Copyright info
 
-            Copyright.Text = My.Application.Info.Copyright.ToString
+            Copyright.Text = My.Application.Info.Copyright
             Me.Refresh()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
